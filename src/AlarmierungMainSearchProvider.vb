@@ -1,5 +1,6 @@
-Imports TORTERIO.Search
-Imports TORTERIO.XMLStructure
+Imports ISH.Search
+Imports ISH.XMLStructure
+Imports ISH.BLL.LROOE
 Imports System.Data.Common
 
 ''' <summary>
@@ -18,9 +19,9 @@ Public Class AlarmierungMainSearchProvider
         End Set
     End Property
 
-    Private m_ds As TORTERIODataSource
+    Private m_ds As ISHDataSource
 
-    Public Sub New(ds As TORTERIODataSource)
+    Public Sub New(ds As ISHDataSource)
         m_Id = Guid.NewGuid
         m_ds = ds
         m_Name = "AlarmierungMainSearchProvider"
@@ -51,7 +52,7 @@ Public Class AlarmierungMainSearchProvider
         Try
             Dim result As SearchResult = New SearchResult()
             Dim SqlWhere As String = ""
-            Dim SecurityPolicy As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicy("Alarmierungsmanagement")
+            Dim SecurityPolicy As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Alarmierungsmanagement")
             If SecurityPolicy.AllowRead Then
                 SqlWhere = GetSQLWhere(Parameter, True, Function(name, value) m_ds.GetNewParameter(name, value)).Item1
                 Dim sqlTable As DataTable = GetSearchProviderData(m_ds, SqlWhere)
@@ -65,12 +66,12 @@ Public Class AlarmierungMainSearchProvider
                                 ' Characters 1-6 of the file name are the property key, matching
                                 ' the liegid join in the query. A file name shorter than six
                                 ' characters throws here, and that row is hidden.
-                                Dim SecPol As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", Adressrow.Item("filename").ToString.Substring(0, 6))
+                                Dim SecPol As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", Adressrow.Item("filename").ToString.Substring(0, 6))
                                 ' At level 600 or above, a row stays only when EDITORS contains
                                 ' the user's PNR followed by ';'. Empty EDITORS always hides the
                                 ' row.
                                 If SecurityPolicy.GroupLevel >= 600 AndAlso SecurityPolicy.AllowRead Then
-                                    If Adressrow.Item("EDITORS").ToString.Length = 0 OrElse Not Adressrow.Item("EDITORS").ToString.Contains(DRARALIOSecurityProvider.CurrentUser.PNR & ";") Then
+                                    If Adressrow.Item("EDITORS").ToString.Length = 0 OrElse Not Adressrow.Item("EDITORS").ToString.Contains(LROOESecurityProvider.CurrentUser.PNR & ";") Then
                                         RowsToRemove.Add(Adressrow)
                                     End If
                                 ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel <= 500 Then
@@ -122,7 +123,7 @@ Public Class AlarmierungMainSearchProvider
         End If
     End Sub
 
-    Public Shared Function GetSearchProviderData(ds As TORTERIODataSource, Optional sqlFilter As String = "") As DataTable
+    Public Shared Function GetSearchProviderData(ds As ISHDataSource, Optional sqlFilter As String = "") As DataTable
         Dim SqlString As String = ""
         'Sql
         SqlString += "select * from (" & vbCrLf

@@ -1,9 +1,9 @@
-Imports TORTERIO.PlugInLib
-Imports TORTERIO.XMLStructure
-Imports TORTERIO.XMLStructure.XMLDocument
-Imports TORTERIO.TORTERIOCollections
-Imports TORTERIO.TORTERIO2DEngine.TORTERIODocuments
-Imports TORTERIO.TORTERIO2DEngine.TORTERIOGraphObjects
+Imports ISH.PlugInLib
+Imports ISH.XMLStructure
+Imports ISH.XMLStructure.XMLDocument
+Imports ISH.ISHCollections
+Imports ISH.ISH2DEngine.ISHDocuments
+Imports ISH.ISH2DEngine.ISHGraphObjects
 Imports Wdock = WeifenLuo.WinFormsUI.Docking
 
 ''' <summary>
@@ -21,14 +21,14 @@ Public Class AlarmierungMain_Service
 
     Private Sub RegisterSearchProvider()
         ' Without a plug-in manager nothing is registered, and no later method here retries.
-        If Not TORTERIO.PlugInLib.PlugInManager.Instance Is Nothing Then
+        If Not ISH.PlugInLib.PlugInManager.Instance Is Nothing Then
             ' The shared Instance keeps a second construction from adding a second provider. Later
             ' services reuse the provider bound to the data source active at first creation.
             If AlarmierungMainSearchProvider.Instance Is Nothing Then
                 ' ActiveProject must already be set, or the constructor throws.
-                AlarmierungMainSearchProvider.Instance = New AlarmierungMainSearchProvider(TORTERIO.XMLStructure.XMLProject.ActiveProject.DefaultDataSource)
+                AlarmierungMainSearchProvider.Instance = New AlarmierungMainSearchProvider(ISH.XMLStructure.XMLProject.ActiveProject.DefaultDataSource)
                 ' Keyed by the provider's own Guid, which is new for each provider created.
-                TORTERIO.PlugInLib.PlugInManager.Instance.SearchProviders.Add(AlarmierungMainSearchProvider.Instance.Id, AlarmierungMainSearchProvider.Instance)
+                ISH.PlugInLib.PlugInManager.Instance.SearchProviders.Add(AlarmierungMainSearchProvider.Instance.Id, AlarmierungMainSearchProvider.Instance)
             End If
         End If
     End Sub
@@ -95,15 +95,15 @@ Public Class AlarmierungMain_Service
 
     End Sub
 
-    Public Sub SelectedGraphElementsChanged(Elements As TORTERIOHashArrayList) Implements IPlugIn.SelectedGraphElementsChanged
+    Public Sub SelectedGraphElementsChanged(Elements As ISHHashArrayList) Implements IPlugIn.SelectedGraphElementsChanged
 
     End Sub
 
-    Public Sub UpgradeElementProperties(BaseElement As ISHGBase, Values As TORTERIOTypeDescriptor) Implements IPlugIn.UpgradeElementProperties
+    Public Sub UpgradeElementProperties(BaseElement As ISHGBase, Values As ISHTypeDescriptor) Implements IPlugIn.UpgradeElementProperties
 
     End Sub
 
-    Public Sub UpgradeTypeDescriptorBeforSelect(SelectedObject As TORTERIOTypeDescriptor) Implements IPlugIn.UpgradeTypeDescriptorBeforSelect
+    Public Sub UpgradeTypeDescriptorBeforSelect(SelectedObject As ISHTypeDescriptor) Implements IPlugIn.UpgradeTypeDescriptorBeforSelect
 
     End Sub
 

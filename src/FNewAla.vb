@@ -1,19 +1,19 @@
 Imports System.Collections.Generic
-Imports TORTERIO.XMLStructure
+Imports ISH.XMLStructure
 Imports System.ComponentModel
-Imports DRARALIOSecurity
+Imports ISH.BLL.LROOE
 
 Public Class FNewAla
-    Private m_ds As TORTERIODataSource
+    Private m_ds As ISHDataSource
     Private m_ValidateText As String = ""
     Private m_ValidateNow As Boolean = False
-    Private m_SecPolicy As DRARALIOSecurityPolicy
+    Private m_SecPolicy As LROOESecurityPolicy
     Private m_LiegId As String
     Private m_ObjId As String
     Private m_Grp As String
     Private m_UGrp As String
 
-    Public Sub New(ByVal ds As TORTERIODataSource, ByVal SecPol As DRARALIOSecurityPolicy, ByVal LiegId As String, ByVal ObjId As String, ByVal Grp As String, ByVal uGrp As String)
+    Public Sub New(ByVal ds As ISHDataSource, ByVal SecPol As LROOESecurityPolicy, ByVal LiegId As String, ByVal ObjId As String, ByVal Grp As String, ByVal uGrp As String)
         ' This call is required by the Windows Form Designer.
         InitializeComponent()
         m_ds = ds
@@ -47,7 +47,7 @@ Public Class FNewAla
                 Dim drcr As New ArrayList
                 For Each dr As DataRow In dt.Rows
                     Try
-                        Dim sp As DRARALIOSecurityPolicy = DRARALIOSecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", dr!liegid)
+                        Dim sp As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", dr!liegid)
                         If Not sp.AllowRead Then
                             drcr.Add(dr)
                         End If
