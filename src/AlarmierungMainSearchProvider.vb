@@ -149,9 +149,9 @@ Public Class AlarmierungMainSearchProvider
         SqlString += ") AS GU on ixXTab.Id2 = gu.GID  " & vbCrLf
         SqlString += "inner join ixUser on ixUser.Id = gu.UserID " & vbCrLf
         SqlString += "where ixXTab.XId = 4 and fms.ClassId in (2,3)" & vbCrLf
-        ' SQL Server SUBSTRING starting at 0 with length 10 returns only the first 9 characters,
-        ' so "ABCDEFGHIJKL" gives "ABCDEFGHI".
-        SqlString += "and fms.RKV_KEY = SUBSTRING(T_ALARMAN_TEXT.FILENAME,0,10)" & vbCrLf
+        ' RKV_KEY is compared with the first 10 characters of the file name, with "_" changed to
+        ' "-", as in GetEditorsList.
+        SqlString += "and fms.RKV_KEY = REPLACE(LEFT(T_ALARMAN_TEXT.FILENAME,10),'_','-')" & vbCrLf
         SqlString += "for xml path('')" & vbCrLf
         ' STUFF removes the leading ';' from the FOR XML list and a trailing ';' is added. When no
         ' user matches, ISNULL adds nothing.
