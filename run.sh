@@ -15,12 +15,12 @@ display() { if [ -n "${DISPLAY:-}" ]; then "$@"; else xvfb-run -a "$@"; fi; }
 case "${1:-test}" in
   test)
     bash stubs/setup-db.sh
-    dotnet build tests/GarlaRen.Tests -nologo -v q
+    dotnet build tests/GarlaRen.Tests -nologo -v q -clp:ErrorsOnly
     display mono "${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" \
       tests/GarlaRen.Tests/bin/Debug/net48/GarlaRen.Tests.dll ;;
   start)
     bash stubs/setup-db.sh --demo
-    dotnet build stubs/Host -nologo -v q
+    dotnet build stubs/Host -nologo -v q -clp:ErrorsOnly
     display mono stubs/Host/bin/Debug/net48/Host.exe ${2:-} ;;
   *) echo "usage: bash run.sh test | start [user id]" >&2; exit 2 ;;
 esac

@@ -42,7 +42,7 @@ Module Host
         For Each searchProvider In PlugInManager.Instance.SearchProviders.Values
             Dim search As New Form With {.Text = searchProvider.DisplayName, .Size = New Size(1000, 500)}
             Dim boxes As New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True}
-            Dim grid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .SelectionMode = DataGridViewSelectionMode.FullRowSelect}
+            Dim grid As New DataGridView With {.Dock = DockStyle.Fill, .ReadOnly = True, .AllowUserToAddRows = False, .SelectionMode = DataGridViewSelectionMode.FullRowSelect}
             For Each p In searchProvider.Parameters
                 boxes.Controls.Add(New Label With {.Text = p.DisplayName, .AutoSize = True, .Margin = New Padding(3, 7, 0, 0)})
                 boxes.Controls.Add(New TextBox With {.Tag = p, .Width = 120})

@@ -68,6 +68,12 @@ Public Class TestHost
         Return Ds.GetValue(sql)
     End Function
 
+    ''' <summary>The FILENAMEs of the data points with the IDs "1,3,…", sorted.</summary>
+    Public Shared Function FileNames(ids As String) As String()
+        If ids = "" Then Return {}
+        Return Ds.RunQuery("SELECT FILENAME FROM T_ALARMAN_TEXT WHERE ID IN (" & ids & ") ORDER BY FILENAME").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
+    End Function
+
     ''' <summary>
     ''' Runs action; each modal window it opens is handed in turn to the next answer, and closed with
     ''' OK when none is left. Returns each window's message, or its title where it has none.
@@ -75,6 +81,7 @@ Public Class TestHost
     Public Shared Function Dialogs(action As Action, ParamArray answers() As Action(Of Form)) As List(Of String)
         Dim seen As New List(Of String)
         Dim handled As New HashSet(Of Form)
+        Dim failure As Exception = Nothing
         Dim timer As New Timer With {.Interval = 50}
         AddHandler timer.Tick, Sub()
                                    For Each f In Application.OpenForms.Cast(Of Form).ToList()
@@ -82,7 +89,14 @@ Public Class TestHost
                                            Dim message = f.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)?.GetValue(f)
                                            seen.Add(CStr(If(message, f.Text)))
                                            Dim answer = If(seen.Count <= answers.Length, answers(seen.Count - 1), Sub(d) d.DialogResult = DialogResult.OK)
-                                           f.BeginInvoke(answer, f)
+                                           f.BeginInvoke(Sub()
+                                                             Try
+                                                                 answer(f)
+                                                             Catch ex As Exception
+                                                                 failure = ex
+                                                                 f.Close()
+                                                             End Try
+                                                         End Sub)
                                        End If
                                    Next
                                End Sub
@@ -93,6 +107,7 @@ Public Class TestHost
         Finally
             timer.Dispose()
         End Try
+        If failure IsNot Nothing Then Throw New Exception("An answer failed", failure)
         Return seen
     End Function
 
@@ -106,6 +121,9 @@ Public Class TestHost
 
     Public Sub Dispose() Implements IDisposable.Dispose
         GetType(SessionService).GetField("SessionValueChangedEvent", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
+        For Each f In Application.OpenForms.Cast(Of Form).ToList()
+            f.Close()
+        Next
         Window.Dispose()
     End Sub
 End Class
