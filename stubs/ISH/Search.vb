@@ -20,7 +20,6 @@ Namespace Search
         ReadOnly Property DisplayName As String
         ReadOnly Property ParameterType As Type
         ReadOnly Property DataType As Dataxs
-        ReadOnly Property Description As String
         Property SQLName As String
         Property SQLOperand As Operand
         Property Value As Object
@@ -33,7 +32,6 @@ Namespace Search
         Public ReadOnly Property DisplayName As String Implements ISearchParameter.DisplayName
         Public ReadOnly Property ParameterType As Type Implements ISearchParameter.ParameterType
         Public ReadOnly Property DataType As ISearchParameter.Dataxs Implements ISearchParameter.DataType
-        Public ReadOnly Property Description As String Implements ISearchParameter.Description
         Public Property SQLName As String Implements ISearchParameter.SQLName
         Public Property SQLOperand As ISearchParameter.Operand Implements ISearchParameter.SQLOperand
         Public Property Value As Object Implements ISearchParameter.Value
@@ -43,7 +41,6 @@ Namespace Search
             Me.DisplayName = displayName
             Me.ParameterType = parameterType
             Me.DataType = dataType
-            Me.Description = description
         End Sub
 
         Public Sub New(name As String, displayName As String, parameterType As Type, description As String, visible As Boolean)

@@ -71,7 +71,7 @@ Namespace XMLStructure
         ''' [name] to name, convert(type, x) to cast(x as type), DATEDIFF(MONTH, to DATEDIFF('MONTH',
         ''' and (SELECT … FOR XML PATH('')) to array_to_string(array(SELECT …), '').
         ''' </summary>
-        Public Shared Function ToPostgres(sql As String) As String
+        Private Shared Function ToPostgres(sql As String) As String
             Const Mark As Char = ChrW(1)
             Dim literals As New List(Of String)
             Dim s = Regex.Replace(sql, "'(?:[^']|'')*'", Function(m)

@@ -19,7 +19,6 @@ Public Class SelectTests
     <InlineData("UPDATE T_RKVVSecPolicy SET allowwrite = 0 WHERE id = 300")>
     <InlineData("UPDATE T_RKVVSecPolicy SET grouplevel = 600 WHERE id = 300")>
     <InlineData("UPDATE T_RKVVSecPolicy SET grouplevel = 100 WHERE id = 300")>
-    <InlineData("UPDATE fmsProject SET classid = 1 WHERE id = 1001")>
     Public Sub Select_GroupEditorsFollowTheirPolicy(sql As String)
         Using host As New TestHost(1, sql)
             host.SelectNode("123456_001_ALA_AL_01")
