@@ -1,15 +1,16 @@
 #!/usr/bin/env bash
 # bash run.sh test             installs what is missing, sets up the database, builds and runs the tests
 # bash run.sh start [user id]  the same with the demo data, then starts the example host (stubs/Host)
-# Run as root (apt-get, and PostgreSQL's set-up as user postgres).
+# Needs root, or sudo, for apt-get and PostgreSQL's set-up.
 set -euo pipefail
 cd "$(dirname "$0")"
 missing=""
 for p in mono-devel libmono-system-windows-forms4.0-cil xvfb postgresql-15; do
   dpkg -s "$p" >/dev/null 2>&1 || missing="$missing $p"
 done
+sudo=""; [ "$(id -u)" = 0 ] || sudo="sudo"
 if [ -n "$missing" ]; then
-  apt-get update && DEBIAN_FRONTEND=noninteractive apt-get install -y $missing
+  $sudo apt-get update && $sudo env DEBIAN_FRONTEND=noninteractive apt-get install -y $missing
 fi
 display() { if [ -n "${DISPLAY:-}" ]; then "$@"; else xvfb-run -a "$@"; fi; }
 case "${1:-test}" in

@@ -1,11 +1,12 @@
 #!/usr/bin/env bash
 # Creates the database "alarman" on the local PostgreSQL 15, SQL Server's stand-in: the T-SQL helpers
 # and the host's tables (stubs/sql), the plug-in's own tables (src/sql) and, with --demo, the demo data.
-# Run as root.
+# Needs root, or sudo.
 set -euo pipefail
 cd "$(dirname "$0")/.."
-pg_ctlcluster 15 main start >/dev/null 2>&1 || pg_ctlcluster 15 main status >/dev/null
-su postgres -c "psql -q -v ON_ERROR_STOP=1" <<'SQL'
+sudo=""; [ "$(id -u)" = 0 ] || sudo="sudo"
+$sudo pg_ctlcluster 15 main start >/dev/null 2>&1 || $sudo pg_ctlcluster 15 main status >/dev/null
+$sudo su postgres -c "psql -q -v ON_ERROR_STOP=1" <<'SQL'
 SET client_min_messages = warning;
 DROP DATABASE IF EXISTS alarman;
 DROP ROLE IF EXISTS alarman;
