@@ -53,7 +53,9 @@ Module Host
                                            CType(box.Tag, ISearchParameter).Value = If(box.Text = "", Nothing, box.Text)
                                        Next
                                        Dim result = searchProvider.Search(searchProvider.Parameters)
-                                       grid.DataSource = If(result Is Nothing, Nothing, result.Table)
+                                       grid.DataSource = Nothing
+                                       If result Is Nothing Then Return
+                                       grid.DataSource = result.Table
                                        For Each column As DataGridViewColumn In grid.Columns
                                            Dim source = result.Table.Columns(column.DataPropertyName)
                                            column.HeaderText = source.Caption
