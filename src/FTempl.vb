@@ -7,7 +7,6 @@ Imports ISH.XMLStructure
 Public Class FTempl
     Private m_ds As ISHDataSource
     Private m_Prefix As String
-    Private m_Values As New DataTable
 
     Public Sub New(ByVal ds As ISHDataSource, ByVal Prefix As String)
         ' This call is required by the Windows Form Designer.
@@ -18,21 +17,20 @@ Public Class FTempl
     End Sub
 
     Private Sub FTempl_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        m_Values.Columns.Add("NAME", GetType(String))
-        m_Values.Columns.Add("VALUE", GetType(String))
         Dim dt As DataTable = m_ds.RunQuery("SELECT [KEY], [VALUE] FROM T_ALARMAN_LOOKUP WHERE TYP='TM' AND LEFT([KEY],10)=@prefix ORDER BY [KEY]", m_ds.GetNewParameter("prefix", m_Prefix))
         For Each dr As DataRow In dt.Rows
-            m_Values.Rows.Add(Mid(CStr(dr("KEY")), 11), dr("VALUE"))
+            dgValues.Rows.Add(Mid(CStr(dr("KEY")), 11), dr("VALUE"))
         Next
-        dgValues.DataSource = m_Values
     End Sub
 
     Private Sub OK_Button_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Try
             dgValues.EndEdit()
             m_ds.ExcecuteNonQuery("DELETE FROM T_ALARMAN_LOOKUP WHERE TYP='TM' AND LEFT([KEY],10)=@prefix", m_ds.GetNewParameter("prefix", m_Prefix))
-            For Each dr As DataRow In m_Values.Select("NAME <> ''")
-                m_ds.ExcecuteNonQuery("INSERT INTO T_ALARMAN_LOOKUP (TYP,[KEY],[VALUE]) VALUES ('TM',@key,@value)", m_ds.GetNewParameter("key", m_Prefix & dr("NAME")), m_ds.GetNewParameter("value", dr("VALUE") & ""))
+            For Each row As DataGridViewRow In dgValues.Rows
+                If Not row.IsNewRow AndAlso row.Cells(colName.Index).Value & "" <> "" Then
+                    m_ds.ExcecuteNonQuery("INSERT INTO T_ALARMAN_LOOKUP (TYP,[KEY],[VALUE]) VALUES ('TM',@key,@value)", m_ds.GetNewParameter("key", m_Prefix & row.Cells(colName.Index).Value), m_ds.GetNewParameter("value", row.Cells(colValue.Index).Value & ""))
+                End If
             Next
             Me.DialogResult = DialogResult.OK
             Me.Close()

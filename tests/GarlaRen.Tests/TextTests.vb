@@ -79,6 +79,7 @@ Public Class TextTests
         End Using
     End Sub
 
+    ' The user changes a value, removes a row and types a new placeholder into the grid's empty row.
     <Fact>
     Public Sub Placeholders_AreEditedForTheSelectedPrefixOnly()
         Using host As New TestHost(1)
@@ -86,17 +87,24 @@ Public Class TextTests
             Dim listed As String() = Nothing
             Dim shown = TestHost.Dialogs(Sub() host.Handler("tsbTempl_Click"),
                 Sub(dlg)
-                    Dim values = CType(CType(dlg.Controls.Find("dgValues", True).Single(), DataGridView).DataSource, DataTable)
-                    listed = values.Rows.Cast(Of DataRow).Select(Function(r) String.Concat(r(0), "=", r(1))).ToArray()
-                    values.Rows(0)("VALUE") = "Haus B"
-                    values.Rows(1).Delete()
-                    values.Rows.Add("Etage", "2. OG")
+                    Dim grid = CType(dlg.Controls.Find("dgValues", True).Single(), DataGridView)
+                    listed = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) String.Concat(r.Cells(0).Value, "=", r.Cells(1).Value)).ToArray()
+                    grid.Rows(0).Cells(1).Value = "Haus B"
+                    grid.Rows.RemoveAt(1)
+                    For Each typed In {"Etage", "2. OG"}
+                        grid.CurrentCell = grid.Rows(1).Cells(If(typed = "Etage", 0, 1))
+                        grid.BeginEdit(True)
+                        grid.EditingControl.Text = typed
+                    Next
                     CType(dlg.Controls.Find("cmdOK", True).Single(), Button).PerformClick()
                 End Sub)
             Assert.Equal({"Vorlagen... 123456_001"}, shown)
             Assert.Equal({"Haus=Verwaltungsgebäude Haus 1", "Ort=Eingangshalle"}, listed)
             Assert.Equal({"123456_001Etage=2. OG", "123456_001Haus=Haus B", "123456_002Haus=Werkstatt", "123456_002Ort=Rolltor Hof", "654321_001Haus=Bettenhaus", "654321_001Ort=Station 3"},
                          TestHost.Ds.RunQuery("SELECT KEY || '=' || VALUE FROM T_ALARMAN_LOOKUP WHERE TYP = 'TM' ORDER BY KEY").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))))
+            host.Find(Of TextBox)("txtTextTempl").Text = "Im <Haus>, <Etage>"
+            TestHost.Dialogs(Sub() host.Handler("tsbSave_Click"))
+            Assert.Equal("Im Haus B, 2. OG", host.Find(Of TextBox)("txtText").Text)
         End Using
     End Sub
 End Class
