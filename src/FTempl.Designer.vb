@@ -34,7 +34,6 @@ Partial Class FTempl
         Me.dgValues.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
                     Or System.Windows.Forms.AnchorStyles.Left) _
                     Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
-        Me.dgValues.AutoGenerateColumns = False
         Me.dgValues.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colName, Me.colValue})
         Me.dgValues.Location = New System.Drawing.Point(12, 12)
         Me.dgValues.Name = "dgValues"
@@ -43,7 +42,6 @@ Partial Class FTempl
         '
         'colName
         '
-        Me.colName.DataPropertyName = "NAME"
         Me.colName.HeaderText = "Platzhalter"
         Me.colName.Name = "colName"
         Me.colName.Width = 150
@@ -51,7 +49,6 @@ Partial Class FTempl
         'colValue
         '
         Me.colValue.AutoSizeMode = System.Windows.Forms.DataGridViewAutoSizeColumnMode.Fill
-        Me.colValue.DataPropertyName = "VALUE"
         Me.colValue.HeaderText = "Wert"
         Me.colValue.Name = "colValue"
         '

@@ -28,8 +28,9 @@ Public Class FTempl
             dgValues.EndEdit()
             m_ds.ExcecuteNonQuery("DELETE FROM T_ALARMAN_LOOKUP WHERE TYP='TM' AND LEFT([KEY],10)=@prefix", m_ds.GetNewParameter("prefix", m_Prefix))
             For Each row As DataGridViewRow In dgValues.Rows
-                If Not row.IsNewRow AndAlso row.Cells(colName.Index).Value & "" <> "" Then
-                    m_ds.ExcecuteNonQuery("INSERT INTO T_ALARMAN_LOOKUP (TYP,[KEY],[VALUE]) VALUES ('TM',@key,@value)", m_ds.GetNewParameter("key", m_Prefix & row.Cells(colName.Index).Value), m_ds.GetNewParameter("value", row.Cells(colValue.Index).Value & ""))
+                Dim name As String = row.Cells(colName.Index).Value & ""
+                If Not row.IsNewRow AndAlso name <> "" Then
+                    m_ds.ExcecuteNonQuery("INSERT INTO T_ALARMAN_LOOKUP (TYP,[KEY],[VALUE]) VALUES ('TM',@key,@value)", m_ds.GetNewParameter("key", m_Prefix & name), m_ds.GetNewParameter("value", row.Cells(colValue.Index).Value & ""))
                 End If
             Next
             Me.DialogResult = DialogResult.OK

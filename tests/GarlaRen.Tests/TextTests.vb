@@ -91,10 +91,11 @@ Public Class TextTests
                     listed = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) String.Concat(r.Cells(0).Value, "=", r.Cells(1).Value)).ToArray()
                     grid.Rows(0).Cells(1).Value = "Haus B"
                     grid.Rows.RemoveAt(1)
-                    For Each typed In {"Etage", "2. OG"}
-                        grid.CurrentCell = grid.Rows(1).Cells(If(typed = "Etage", 0, 1))
+                    Dim typed = {"Etage", "2. OG"}
+                    For column = 0 To 1
+                        grid.CurrentCell = grid.Rows(1).Cells(column)
                         grid.BeginEdit(True)
-                        grid.EditingControl.Text = typed
+                        grid.EditingControl.Text = typed(column)
                     Next
                     CType(dlg.Controls.Find("cmdOK", True).Single(), Button).PerformClick()
                 End Sub)
