@@ -25,7 +25,7 @@ Public Class TestHost
         If sql <> "" Then Ds.ExcecuteNonQuery(sql)
         XMLProject.ActiveProject = New XMLProject With {.DefaultDataSource = Ds}
         XMLProject.ActiveProject.DataSources.Add("DRARALIO_SQLServer", Ds)
-        Dim user = Ds.RunQuery("SELECT id, pnr, name FROM ixuser WHERE id = " & userId).Rows(0)
+        Dim user = Ds.RunQuery("SELECT id, pnr, name FROM ixuser WHERE id = @id", Ds.GetNewParameter("id", userId)).Rows(0)
         LROOESecurityProvider.CurrentUser = New LROOEUser With {.ID = userId, .PNR = CStr(user("pnr")), .Name = CStr(user("name"))}
         PlugInManager.Instance = New PlugInManager With {.ReportsPath = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Reports")}
         If Not show Then Return
@@ -70,8 +70,8 @@ Public Class TestHost
 
     ''' <summary>The FILENAMEs of the data points with the IDs "1,3,…", sorted.</summary>
     Public Shared Function FileNames(ids As String) As String()
-        If ids = "" Then Return {}
-        Return Ds.RunQuery("SELECT FILENAME FROM T_ALARMAN_TEXT WHERE ID IN (" & ids & ") ORDER BY FILENAME").Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
+        Dim list = ids.Split({","c}, StringSplitOptions.RemoveEmptyEntries).Select(AddressOf Integer.Parse).ToArray()
+        Return Ds.RunQuery("SELECT FILENAME FROM T_ALARMAN_TEXT WHERE ID = ANY(@ids) ORDER BY FILENAME", Ds.GetNewParameter("ids", list)).Rows.Cast(Of DataRow).Select(Function(r) CStr(r(0))).ToArray()
     End Function
 
     ''' <summary>
