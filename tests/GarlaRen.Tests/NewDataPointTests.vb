@@ -1,17 +1,13 @@
 Public Class NewDataPointTests
     Private Shared Function Fill(og As String, ug As String, slot As Integer, Optional sites As List(Of String) = Nothing) As Action(Of Form)
         Return Sub(dlg)
-                   If sites IsNot Nothing Then sites.AddRange(Find(Of ComboBox)(dlg, "cmbLieg").Items.Cast(Of DataRowView).Select(Function(r) CStr(r("liegid"))))
-                   Find(Of ComboBox)(dlg, "cmbOG").Text = og
-                   Find(Of ComboBox)(dlg, "cmbUG").Text = ug
-                   Find(Of NumericUpDown)(dlg, "numPlatz").Value = slot
-                   Find(Of Button)(dlg, "cmdOK").PerformClick()
+                   If sites IsNot Nothing Then sites.AddRange(TestHost.Find(Of ComboBox)(dlg, "cmbLieg").Items.Cast(Of DataRowView).Select(Function(r) CStr(r("liegid"))))
+                   TestHost.Find(Of ComboBox)(dlg, "cmbOG").Text = og
+                   TestHost.Find(Of ComboBox)(dlg, "cmbUG").Text = ug
+                   TestHost.Find(Of NumericUpDown)(dlg, "numPlatz").Value = slot
+                   TestHost.Find(Of Button)(dlg, "cmdOK").PerformClick()
                    If dlg.Visible Then dlg.Close()
                End Sub
-    End Function
-
-    Private Shared Function Find(Of T As Control)(dlg As Form, name As String) As T
-        Return CType(dlg.Controls.Find(name, True).Single(), T)
     End Function
 
     <Fact>

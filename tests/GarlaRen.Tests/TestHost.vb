@@ -37,7 +37,12 @@ Public Class TestHost
     End Sub
 
     Public Function Find(Of T As Control)(name As String) As T
-        Return CType(Main.Controls.Find(name, True).Single(), T)
+        Return Find(Of T)(Main, name)
+    End Function
+
+    ''' <summary>The one control of that name within parent, at any depth.</summary>
+    Public Shared Function Find(Of T As Control)(parent As Control, name As String) As T
+        Return CType(parent.Controls.Find(name, True).Single(), T)
     End Function
 
     Public Function Tool(name As String) As ToolStripItem

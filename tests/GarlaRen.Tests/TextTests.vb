@@ -87,7 +87,7 @@ Public Class TextTests
             Dim listed As String() = Nothing
             Dim shown = TestHost.Dialogs(Sub() host.Handler("tsbTempl_Click"),
                 Sub(dlg)
-                    Dim grid = CType(dlg.Controls.Find("dgValues", True).Single(), DataGridView)
+                    Dim grid = TestHost.Find(Of DataGridView)(dlg, "dgValues")
                     listed = grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) String.Concat(r.Cells(0).Value, "=", r.Cells(1).Value)).ToArray()
                     grid.Rows(0).Cells(1).Value = "Haus B"
                     grid.Rows.RemoveAt(1)
@@ -97,7 +97,7 @@ Public Class TextTests
                         grid.BeginEdit(True)
                         grid.EditingControl.Text = typed(column)
                     Next
-                    CType(dlg.Controls.Find("cmdOK", True).Single(), Button).PerformClick()
+                    TestHost.Find(Of Button)(dlg, "cmdOK").PerformClick()
                 End Sub)
             Assert.Equal({"Vorlagen... 123456_001"}, shown)
             Assert.Equal({"Haus=Verwaltungsgebäude Haus 1", "Ort=Eingangshalle"}, listed)
