@@ -169,11 +169,10 @@ Public Class AlarmierungMain
                                 noaccess.Add(dr)
                             End If
                         Else
-                            ' Below 600, a row is dropped when the per-site policy denies read,
-                            ' unless that policy's GroupLevel lies between 501 and 599.
+                            ' Below 600, a row is dropped when the per-site policy denies read.
                             If Not msecp.AllowRead AndAlso msecp.GroupLevel <= 500 Then
                                 noaccess.Add(dr)
-                            ElseIf Not msecp.AllowRead AndAlso msecp.GroupLevel >= 600 Then
+                            ElseIf Not msecp.AllowRead AndAlso msecp.GroupLevel > 500 Then
                                 noaccess.Add(dr)
                             End If
                         End If

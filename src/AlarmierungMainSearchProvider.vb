@@ -76,7 +76,7 @@ Public Class AlarmierungMainSearchProvider
                                     End If
                                 ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel <= 500 Then
                                     RowsToRemove.Add(Adressrow)
-                                ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel >= 600 Then
+                                ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel > 500 Then
                                     RowsToRemove.Add(Adressrow)
                                 End If
                             Catch ex As Exception

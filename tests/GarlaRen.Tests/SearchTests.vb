@@ -23,6 +23,7 @@ Public Class SearchTests
     <InlineData(1, "", "FILENAME", "654321", "5,6")>
     <InlineData(4, "", "", "", "1,3,6")>
     <InlineData(5, "", "", "", "1,2,3,4")>
+    <InlineData(5, "UPDATE T_RKVVSecPolicy SET grouplevel = 550 WHERE id = 302", "", "", "1,2,3,4")>
     <InlineData(1, "UPDATE T_RKVVSecPolicy SET allowread = 0 WHERE id = 100", "", "", "")>
     Public Sub Search_FindsByParameterAndRights(userId As Integer, sql As String, name As String, value As String, ids As String)
         Using New TestHost(userId, sql, show:=False)
