@@ -316,9 +316,15 @@ Public Class AlarmierungMain
         Dim sUG As String = ""
 
         If trvContent.SelectedNode IsNot Nothing Then
-            ' Each FullPath segment must begin with the code of its level, since its leading
-            ' characters are taken as that code.
-            Dim sPath() As String = trvContent.SelectedNode.FullPath.Split("\")
+            ' The node keys from the root down hold the code of each level; the texts of the
+            ' group levels may be lookup names instead.
+            Dim sKeys As New List(Of String)
+            Dim node As TreeNode = trvContent.SelectedNode
+            Do While node IsNot Nothing
+                sKeys.Insert(0, node.Name)
+                node = node.Parent
+            Loop
+            Dim sPath() As String = sKeys.ToArray()
 
             If sPath.Length >= 1 Then sLieg = sPath(0).Substring(0, 6)
             If sPath.Length >= 2 Then sObj = sPath(1).Substring(0, 3)
