@@ -110,7 +110,7 @@ Public Class AlarmierungMain
             End If
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden des Alarmierungsmanagements!" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -427,8 +427,9 @@ Public Class AlarmierungMain
     End Sub
 
     Private Sub txtTextTempl_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txtTextTempl.KeyPress, txtText.KeyPress
-        ' Backspace and Enter skip the size checks and always mark the text as changed.
-        If e.KeyChar <> vbBack And e.KeyChar <> vbCr Then
+        ' Backspace, and Enter below 25 lines, skip the size checks and always mark the text as
+        ' changed.
+        If e.KeyChar <> vbBack And (e.KeyChar <> vbCr Or txtTextTempl.Lines.Length >= 25) Then
             'Der Bereich in dem etwas geändert wurde
             If txtTextTempl.Lines.Length >= 25 Then
                 e.Handled = True
@@ -518,6 +519,7 @@ Public Class AlarmierungMain
             ' FillTree only adds nodes whose keys are missing. Without clearing, existing leaves
             ' would keep their old TextInfo with the text from before the recalculation.
             Me.trvContent.Nodes.Clear()
+            m_SelectedNodes.Clear()
 
             FillTree()
 
@@ -531,7 +533,7 @@ Public Class AlarmierungMain
             End If
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Umarbeiten der Vorlagen!" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Vorlagen umarbeiten...")
         End Try
     End Sub
 
@@ -548,7 +550,7 @@ Public Class AlarmierungMain
                 m_datasource.ExcecuteNonQuery("UPDATE T_ALARMAN_TEXT SET EDITORS=@editors WHERE ID=" & ti.Id, New Data.Common.DbParameter() {m_datasource.GetNewParameter("editors", PersonSelector.PNRs)})
             End If
         Catch ex As Exception
-
+            MsgBox("Fehler beim Speichern der Bearbeiter!" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Bearbeiter...")
         End Try
     End Sub
 

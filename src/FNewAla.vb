@@ -75,7 +75,7 @@ Public Class FNewAla
             End Try
 
         Catch ex As Exception
-
+            MsgBox("Fehler beim Laden der Liegenschaften!" & vbCrLf & ex.Message, MsgBoxStyle.Critical)
         End Try
     End Sub
 
@@ -135,6 +135,7 @@ Public Class FNewAla
             ' open without inserting.
             If CStr(m_ds.GetValue("SELECT FILENAME FROM T_ALARMAN_TEXT WHERE FILENAME='" & Replace(Datenpunkt, "'", "''") & "'")) <> String.Empty Then
                 MsgBox("Datenpunkt ist bereits vorhanden!", MsgBoxStyle.Exclamation, "")
+                m_ValidateNow = False
                 Exit Sub
 
             Else

@@ -5,13 +5,13 @@ Public Class TextTests
         Return TestHost.Ds.RunQuery("SELECT FILENAME, TEXT FROM T_ALARMAN_TEXT ORDER BY FILENAME").Rows.Cast(Of DataRow).Select(Function(r) String.Concat(r(0), "=", r(1))).ToArray()
     End Function
 
-    ' The handler refuses any key but Backspace and Enter at 25 lines, and a key on a line of 74
-    ' characters.
+    ' The handler refuses any key but Backspace at 25 lines, and any key but Backspace and Enter on
+    ' a line of 74 characters.
     <Theory>
     <InlineData(25, 10, "a", "Achtung, es können nicht mehr als 25 Zeilen dargestellt werden!")>
     <InlineData(1, 74, "a", "Achtung, es können nicht mehr als 75 Zeichen pro Zeile dargestellt werden!")>
     <InlineData(1, 73, "a", Nothing)>
-    <InlineData(25, 74, vbCr, Nothing)>
+    <InlineData(24, 74, vbCr, Nothing)>
     Public Sub Input_RefusesKeysPastTheLimits(lines As Integer, length As Integer, key As String, message As String)
         Using host As New TestHost(1)
             host.SelectNode(Leaf)
