@@ -379,24 +379,23 @@ Public Class AlarmierungMain
         Try
             Dim ti As TextInfo = CType(trvContent.SelectedNode.Tag, TextInfo)
 
-            Dim nLieg As TreeNode = trvContent.SelectedNode
-            Dim nObj As TreeNode = nLieg.Parent
-            Dim nOG As TreeNode = nLieg.Parent.Parent
-            Dim nUG As TreeNode = nLieg.Parent.Parent.Parent
-            Dim nRaum As TreeNode = nLieg.Parent.Parent.Parent.Parent
+            Dim nRaum As TreeNode = trvContent.SelectedNode
+            Dim nUG As TreeNode = nRaum.Parent
+            Dim nOG As TreeNode = nRaum.Parent.Parent
+            Dim nObj As TreeNode = nRaum.Parent.Parent.Parent
+            Dim nLieg As TreeNode = nRaum.Parent.Parent.Parent.Parent
 
-            ' nLieg is the selected leaf, and each following name is one level higher, ending with
-            ' nRaum as the root. When the leaf is the only child, it and its parent are removed,
+            ' When the leaf is the only child of its subgroup, it and the subgroup are removed,
             ' then each ancestor left empty is removed in turn.
-            If nObj.Nodes.Count = 1 Then
-                nObj.Nodes.Remove(nLieg)
-                nOG.Nodes.Remove(nObj)
+            If nUG.Nodes.Count = 1 Then
+                nUG.Nodes.Remove(nRaum)
+                nOG.Nodes.Remove(nUG)
 
-                If nOG.Nodes.Count = 0 Then nUG.Nodes.Remove(nOG)
-                If nUG.Nodes.Count = 0 Then nRaum.Nodes.Remove(nUG)
-                If nRaum.Nodes.Count = 0 Then trvContent.Nodes.Remove(nRaum)
+                If nOG.Nodes.Count = 0 Then nObj.Nodes.Remove(nOG)
+                If nObj.Nodes.Count = 0 Then nLieg.Nodes.Remove(nObj)
+                If nLieg.Nodes.Count = 0 Then trvContent.Nodes.Remove(nLieg)
             Else
-                nObj.Nodes.Remove(nLieg)
+                nUG.Nodes.Remove(nRaum)
             End If
 
 
