@@ -416,11 +416,11 @@ Public Class AlarmierungMain
     Private Sub tsbTempl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tsbTempl.Click
         Dim ti As TextInfo = CType(trvContent.SelectedNode.Tag, TextInfo)
 
-        ' The first 10 characters select the template set for sLieg and sObj together, as
+        ' The first 10 characters select the template set for the site and object together, as
         ' tsbCalc_Click does.
-        Dim sLieg As String = ti.FileName.Substring(0, 10)
+        Dim sPrefix As String = ti.FileName.Substring(0, 10)
 
-        Dim dlg As New FTempl(m_datasource, sLieg)
+        Dim dlg As New FTempl(m_datasource, sPrefix)
 
         dlg.ShowDialog()
     End Sub
@@ -480,38 +480,36 @@ Public Class AlarmierungMain
 
             For Each dr As DataRow In dtTemplates.Rows
                 ' KEY holds the 10-character filename prefix it applies to, followed by the
-                ' placeholder name. A KEY of 14 characters gives file = characters 1–10 and tempi
-                ' = characters 11–14. When a KEY occurs twice, the first VALUE wins.
-                Dim file As String = dr("KEY").ToString.Substring(0, 10)
-                Dim tempi As String = Mid(CType(dr("KEY"), String), 11)
+                ' placeholder name. A KEY of 14 characters gives prefix = characters 1–10 and
+                ' placeholder = characters 11–14. When a KEY occurs twice, the first VALUE wins.
+                Dim prefix As String = dr("KEY").ToString.Substring(0, 10)
+                Dim placeholder As String = Mid(CType(dr("KEY"), String), 11)
 
-                If Not dicTempl.ContainsKey(file) Then dicTempl.Add(file, New Dictionary(Of String, String))
-                If Not dicTempl(file).ContainsKey(tempi) Then dicTempl(file).Add(tempi, CType(dr("VALUE"), String))
+                If Not dicTempl.ContainsKey(prefix) Then dicTempl.Add(prefix, New Dictionary(Of String, String))
+                If Not dicTempl(prefix).ContainsKey(placeholder) Then dicTempl(prefix).Add(placeholder, CType(dr("VALUE"), String))
             Next
 
-            dtTemplates = m_datasource.RunQuery("SELECT * FROM T_ALARMAN_TEXT WHERE LEFT(FILENAME,6)=@lie", m_datasource.GetNewParameter("lie", lie))
+            Dim dtTexts As DataTable = m_datasource.RunQuery("SELECT * FROM T_ALARMAN_TEXT WHERE LEFT(FILENAME,6)=@lie", m_datasource.GetNewParameter("lie", lie))
 
-            For Each dr As DataRow In dtTemplates.Rows
+            For Each dr As DataRow In dtTexts.Rows
                 'Kommt immer der Type unter, deshalb von der Lieg herkommend
-                Dim temp As String = ""
+                Dim sText As String = ""
                 ' Rows with an empty TEXT_TEMPL keep their TEXT unchanged.
                 If (dr("TEXT_TEMPL") & "") <> String.Empty Then
-                    temp = CType(dr("TEXT_TEMPL"), String)
+                    sText = CType(dr("TEXT_TEMPL"), String)
 
-                    Dim lieg As String = dr("FILENAME").ToString.Substring(0, 10)
+                    Dim prefix As String = dr("FILENAME").ToString.Substring(0, 10)
 
-                    If dicTempl.ContainsKey(lieg) Then
-                        For Each locTemp As String In dicTempl(lieg).Keys
+                    If dicTempl.ContainsKey(prefix) Then
+                        For Each placeholder As String In dicTempl(prefix).Keys
                             ' Placeholders are written as <name>, and every occurrence is
                             ' replaced. Rows whose prefix has no entries get the template copied
                             ' into TEXT with its placeholders left in place.
-                            temp = temp.Replace("<" & locTemp & ">", dicTempl(lieg)(locTemp))
+                            sText = sText.Replace("<" & placeholder & ">", dicTempl(prefix)(placeholder))
                         Next
                     End If
 
-                    Dim p As Data.Common.DbParameter = m_datasource.GetNewParameter("text", temp)
-
-                    m_datasource.RunQuery("UPDATE T_ALARMAN_TEXT SET TEXT=@text WHERE ID=" & dr("ID"), p)
+                    m_datasource.RunQuery("UPDATE T_ALARMAN_TEXT SET TEXT=@text WHERE ID=" & dr("ID"), m_datasource.GetNewParameter("text", sText))
                 End If
             Next
 
