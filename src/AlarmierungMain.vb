@@ -71,9 +71,7 @@ Public Class AlarmierungMain
         Me.ContainerForm.MinimumSize = New Drawing.Size(Me.MinimumSize.Width + 10, Me.MinimumSize.Height + 30)
 
         'set the icon for the container
-        Dim dwDWMRestorehIcon As IntPtr
-        dwDWMRestorehIcon = My.Resources.PlugInIcon.GetHicon()
-        ContainerForm.Icon = System.Drawing.Icon.FromHandle(dwDWMRestorehIcon)
+        ContainerForm.Icon = System.Drawing.Icon.FromHandle(My.Resources.PlugInIcon.GetHicon())
 
         dgZust.AutoGenerateColumns = False
 
@@ -324,12 +322,11 @@ Public Class AlarmierungMain
                 sKeys.Insert(0, node.Name)
                 node = node.Parent
             Loop
-            Dim sPath() As String = sKeys.ToArray()
 
-            If sPath.Length >= 1 Then sLieg = sPath(0).Substring(0, 6)
-            If sPath.Length >= 2 Then sObj = sPath(1).Substring(0, 3)
-            If sPath.Length >= 3 Then sOG = sPath(2).Substring(0, 3)
-            If sPath.Length >= 4 Then sUG = sPath(3).Substring(0, 2)
+            If sKeys.Count >= 1 Then sLieg = sKeys(0).Substring(0, 6)
+            If sKeys.Count >= 2 Then sObj = sKeys(1).Substring(0, 3)
+            If sKeys.Count >= 3 Then sOG = sKeys(2).Substring(0, 3)
+            If sKeys.Count >= 4 Then sUG = sKeys(3).Substring(0, 2)
         End If
 
         Dim dlg As New FNewAla(m_datasource, m_SecPolicy, sLieg, sObj, sOG, sUG)
@@ -345,14 +342,10 @@ Public Class AlarmierungMain
 
             ' TextInfo is a Structure, so the edited values must be stored back into Tag as a new
             ' value; changing the local copy would leave the node unchanged.
-            trvContent.SelectedNode.Tag = New TextInfo(ti.Id, ti.FileName, txtText.Text, txtTextTempl.Text, tbCHDAT.Text, tbCHUser.Text)
+            ti = New TextInfo(ti.Id, ti.FileName, txtText.Text, txtTextTempl.Text, tbCHDAT.Text, tbCHUser.Text)
+            trvContent.SelectedNode.Tag = ti
 
-            ti = CType(trvContent.SelectedNode.Tag, TextInfo)
-
-            Dim params As New List(Of Data.Common.DbParameter)
-            params.Add(m_datasource.GetNewParameter("text", ti.Text))
-            params.Add(m_datasource.GetNewParameter("texttempl", ti.TextTempl))
-            m_datasource.ExcecuteNonQuery("UPDATE T_ALARMAN_TEXT SET TEXT=@text, TEXT_TEMPL=@texttempl WHERE ID=" & ti.Id, params.ToArray)
+            m_datasource.ExcecuteNonQuery("UPDATE T_ALARMAN_TEXT SET TEXT=@text, TEXT_TEMPL=@texttempl WHERE ID=" & ti.Id, m_datasource.GetNewParameter("text", ti.Text), m_datasource.GetNewParameter("texttempl", ti.TextTempl))
 
             ' Saving also counts as a check: Pruefen stamps the date and user on the record and
             ' schedules the follow-up appointment.
@@ -544,7 +537,7 @@ Public Class AlarmierungMain
 
             If PersonSelector.ShowSelector(Me) = System.Windows.Forms.DialogResult.OK Then
                 ' PNRs replaces the whole EDITORS list.
-                m_datasource.ExcecuteNonQuery("UPDATE T_ALARMAN_TEXT SET EDITORS=@editors WHERE ID=" & ti.Id, New Data.Common.DbParameter() {m_datasource.GetNewParameter("editors", PersonSelector.PNRs)})
+                m_datasource.ExcecuteNonQuery("UPDATE T_ALARMAN_TEXT SET EDITORS=@editors WHERE ID=" & ti.Id, m_datasource.GetNewParameter("editors", PersonSelector.PNRs))
             End If
         Catch ex As Exception
             MsgBox("Fehler beim Speichern der Bearbeiter!" & vbCrLf & ex.Message, MsgBoxStyle.Critical, "Bearbeiter...")
@@ -837,8 +830,7 @@ Public Class AlarmierungMain
                 ' fallback is used only when the selection gave no floor IDs, and it takes the
                 ' first matching graph object.
                 If v.RKVId <> String.Empty AndAlso v.RKVId Like "?#####-000*" Then
-                    Dim strHelp As String = "'" & v.RKVId.Substring(0, 10) & "-100'"
-                    strFloorIds = strHelp
+                    strFloorIds = "'" & v.RKVId.Substring(0, 10) & "-100'"
                     FloorIdlist = strFloorIds.Split(",")
                     Exit For
                 End If
