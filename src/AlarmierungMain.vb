@@ -185,8 +185,8 @@ Public Class AlarmierungMain
                 ' Rows are collected first and removed afterwards because removing from
                 ' dtFiles.Rows inside a For Each over the same collection would break the
                 ' enumeration.
-                For Each DataRow As DataRow In noaccess
-                    dtFiles.Rows.Remove(DataRow)
+                For Each row As DataRow In noaccess
+                    dtFiles.Rows.Remove(row)
                 Next
             End If
 
@@ -628,8 +628,8 @@ Public Class AlarmierungMain
 
         ' Setting Checked on a child raises AfterCheck again, so the whole subtree follows; only
         ' leaves are kept in m_SelectedNodes.
-        For Each tnChilds As TreeNode In e.Node.Nodes
-            tnChilds.Checked = e.Node.Checked
+        For Each tnChild As TreeNode In e.Node.Nodes
+            tnChild.Checked = e.Node.Checked
         Next
     End Sub
 

@@ -39,12 +39,12 @@ Public Class AlarmierungMainSearchProvider
     Private Sub AddParameters()
         m_Parameters = New List(Of ISearchParameter)
         m_Parameters.Add(New SearchParameter("Bearbeiter", "Bearbeiter", GetType(String), ISearchParameter.Dataxs.M2M, "Geben Sie eine PNR oder $PNR$ für die ausführende PNR ein", True))
-        Dim LastVersionMonth As New SearchParameter("LastChangeMonth", "Letzte Änderung", GetType(Integer), "vor x Monaten", True)
+        Dim LastChangeMonth As New SearchParameter("LastChangeMonth", "Letzte Änderung", GetType(Integer), "vor x Monaten", True)
         ' The filter compares whole calendar months since CHDAT with the entered value using >=.
         ' Entering 3 keeps texts last changed three or more month boundaries ago.
-        LastVersionMonth.SQLName = "DATEDIFF(MONTH,CHDAT,GETDATE())"
-        LastVersionMonth.SQLOperand = ISearchParameter.Operand.gleich_oder_größer
-        m_Parameters.Add(LastVersionMonth)
+        LastChangeMonth.SQLName = "DATEDIFF(MONTH,CHDAT,GETDATE())"
+        LastChangeMonth.SQLOperand = ISearchParameter.Operand.gleich_oder_größer
+        m_Parameters.Add(LastChangeMonth)
         m_Parameters.Add(New SearchParameter("FILENAME", "Filename", GetType(String), "", True))
     End Sub
 
@@ -61,28 +61,28 @@ Public Class AlarmierungMainSearchProvider
                     ' At group level 100 or below no row is checked, and every row the query
                     ' returns is shown.
                     If SecurityPolicy.GroupLevel > 100 AndAlso SecurityPolicy.AllowRead Then
-                        For Each Adressrow As DataRow In sqlTable.Rows
+                        For Each row As DataRow In sqlTable.Rows
                             Try
                                 ' Characters 1-6 of the file name are the property key, matching
                                 ' the liegid join in the query. A file name shorter than six
                                 ' characters throws here, and that row is hidden.
-                                Dim SecPol As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", Adressrow.Item("filename").ToString.Substring(0, 6))
+                                Dim SecPol As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", row.Item("filename").ToString.Substring(0, 6))
                                 ' At level 600 or above, a row stays only when EDITORS contains
                                 ' the user's PNR followed by ';'. Empty EDITORS always hides the
                                 ' row.
                                 If SecurityPolicy.GroupLevel >= 600 AndAlso SecurityPolicy.AllowRead Then
-                                    If Adressrow.Item("EDITORS").ToString.Length = 0 OrElse Not Adressrow.Item("EDITORS").ToString.Contains(LROOESecurityProvider.CurrentUser.PNR & ";") Then
-                                        RowsToRemove.Add(Adressrow)
+                                    If row.Item("EDITORS").ToString.Length = 0 OrElse Not row.Item("EDITORS").ToString.Contains(LROOESecurityProvider.CurrentUser.PNR & ";") Then
+                                        RowsToRemove.Add(row)
                                     End If
                                 ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel <= 500 Then
-                                    RowsToRemove.Add(Adressrow)
+                                    RowsToRemove.Add(row)
                                 ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel > 500 Then
-                                    RowsToRemove.Add(Adressrow)
+                                    RowsToRemove.Add(row)
                                 End If
                             Catch ex As Exception
                                 ' Any failure while checking a row hides that row rather than
                                 ' showing it.
-                                RowsToRemove.Add(Adressrow)
+                                RowsToRemove.Add(row)
                             End Try
                         Next
                     End If

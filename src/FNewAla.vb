@@ -44,20 +44,20 @@ Public Class FNewAla
             Dim dt As DataTable = m_ds.RunQuery(SqlStr)
 
             If m_SecPolicy.GroupLevel > 100 Then
-                Dim drcr As New ArrayList
+                Dim drRemove As New ArrayList
                 For Each dr As DataRow In dt.Rows
                     Try
                         Dim sp As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", dr!liegid)
                         If Not sp.AllowRead Then
-                            drcr.Add(dr)
+                            drRemove.Add(dr)
                         End If
                     Catch ex As Exception
                     End Try
                 Next
                 ' Rows are removed in a second loop because removing them inside the For Each over
                 ' dt.Rows would break the enumeration.
-                For Each dritem As DataRow In drcr
-                    dt.Rows.Remove(dritem)
+                For Each row As DataRow In drRemove
+                    dt.Rows.Remove(row)
                 Next
             End If
 
@@ -121,7 +121,7 @@ Public Class FNewAla
         If ValidateChildren() Then
             ' Width of the slot part is its digit count but at least 2, so 7 becomes "07", 123
             ' stays "123" and 9999 (the maximum) stays "9999".
-            Dim c As Integer = IIf(numPlatz.Value.ToString.Length < 3, 2, numPlatz.Value.ToString.Length)
+            Dim digits As Integer = IIf(numPlatz.Value.ToString.Length < 3, 2, numPlatz.Value.ToString.Length)
             ' Every dash in the object value, including the one between LIEGID and OBJID, becomes
             ' an underscore; object "A1-B2", group ALA, subgroup AL and slot 7 give
             ' "A1_B2_ALA_AL_07".
@@ -129,7 +129,7 @@ Public Class FNewAla
             cmbObj.SelectedValue.ToString.Replace("-", "_") & "_" & _
             cmbOG.Text.ToUpper & "_" & _
             cmbUG.Text.ToUpper & "_" & _
-            Microsoft.VisualBasic.Right((New String("0", c)) & numPlatz.Value, c)
+            Microsoft.VisualBasic.Right((New String("0", digits)) & numPlatz.Value, digits)
 
             ' A non-empty FILENAME means this data point already exists; the dialog then stays
             ' open without inserting.
