@@ -144,8 +144,8 @@ Public Class AlarmierungMain
             Dim dtFiles As DataTable = m_datasource.RunQuery(sSQL)
 
             'Sperre für bestimmte Anwender
-            ' Liste pflegen welche PNR zu ignorieren
-            Dim strNoAccUsers As String = LROOESecurityProvider.CurrentUser.PNR & ";"
+            ' The user's own PNR as it stands in EDITORS, followed by ";".
+            Dim strOwnPNR As String = LROOESecurityProvider.CurrentUser.PNR & ";"
 
             ' Up to GroupLevel 100 no row is filtered.
             If m_SecPolicy.GroupLevel > 100 Then
@@ -163,7 +163,7 @@ Public Class AlarmierungMain
                         ' in this case.
                         If m_SecPolicy.GroupLevel >= 600 AndAlso m_SecPolicy.AllowRead Then
                             ' Liste der Bearbeiter prüfen
-                            If dr("EDITORS").ToString.Length = 0 OrElse dr("EDITORS").ToString.Contains(strNoAccUsers) = False Then
+                            If dr("EDITORS").ToString.Length = 0 OrElse dr("EDITORS").ToString.Contains(strOwnPNR) = False Then
                                 noaccess.Add(dr)
                             End If
                         Else
