@@ -463,11 +463,11 @@ Public Class AlarmierungMain
 
             Dim ti As TextInfo = CType(Me.trvContent.SelectedNode.Tag, TextInfo)
 
-            Dim lie As String = ti.FileName.Substring(0, 6)
+            Dim sLieg As String = ti.FileName.Substring(0, 6)
 
             ' The calculation covers every text of the selected node's site (the first 6
             ' characters of the filename), not just the selected one.
-            Dim dtTemplates As DataTable = m_datasource.RunQuery("SELECT * FROM T_ALARMAN_LOOKUP WHERE TYP='TM' AND LEFT([KEY],6)=@lie", m_datasource.GetNewParameter("lie", lie))
+            Dim dtTemplates As DataTable = m_datasource.RunQuery("SELECT * FROM T_ALARMAN_LOOKUP WHERE TYP='TM' AND LEFT([KEY],6)=@lie", m_datasource.GetNewParameter("lie", sLieg))
 
             Dim dicTempl As New Dictionary(Of String, Dictionary(Of String, String))
 
@@ -482,7 +482,7 @@ Public Class AlarmierungMain
                 If Not dicTempl(prefix).ContainsKey(placeholder) Then dicTempl(prefix).Add(placeholder, CType(dr("VALUE"), String))
             Next
 
-            Dim dtTexts As DataTable = m_datasource.RunQuery("SELECT * FROM T_ALARMAN_TEXT WHERE LEFT(FILENAME,6)=@lie", m_datasource.GetNewParameter("lie", lie))
+            Dim dtTexts As DataTable = m_datasource.RunQuery("SELECT * FROM T_ALARMAN_TEXT WHERE LEFT(FILENAME,6)=@lie", m_datasource.GetNewParameter("lie", sLieg))
 
             For Each dr As DataRow In dtTexts.Rows
                 'Kommt immer der Type unter, deshalb von der Lieg herkommend
