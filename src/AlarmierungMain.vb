@@ -701,8 +701,7 @@ Public Class AlarmierungMain
             Dim sFiles As String = GetSelectedAlarmpoints()
 
             If sFiles IsNot Nothing AndAlso sFiles <> String.Empty Then
-                Dim ReportPath As String = PlugInManager.ReportsPath
-                Dim freps As New FReports(ReportPath, "ALARM", objects, m_datasource.Connection, "", LROOESecurityProvider.CurrentUser.Name, ReportWindowStyle.WithSelection, EnumReportAusgabe.Standard)
+                Dim freps As New FReports(PlugInManager.ReportsPath, "ALARM", objects, m_datasource.Connection, "", LROOESecurityProvider.CurrentUser.Name, ReportWindowStyle.WithSelection, EnumReportAusgabe.Standard)
 
                 AddHandler freps.FormClosing, AddressOf ReportFormClosing
                 AddHandler freps.ArrangeReportWindows, AddressOf ArrangeReportWindows
