@@ -52,7 +52,7 @@ Public Class AlarmierungMainSearchProvider
         Try
             Dim result As SearchResult = New SearchResult()
             Dim SqlWhere As String = ""
-            Dim SecurityPolicy As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicy("Alarmierungsmanagement")
+            Dim SecurityPolicy As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicy(AlarmierungMain.ProvidedName)
             If SecurityPolicy.AllowRead Then
                 SqlWhere = GetSQLWhere(Parameter, True, Function(name, value) m_ds.GetNewParameter(name, value)).Item1
                 Dim sqlTable As DataTable = GetSearchProviderData(m_ds, SqlWhere)
@@ -66,7 +66,7 @@ Public Class AlarmierungMainSearchProvider
                                 ' Characters 1-6 of the file name are the property key, matching
                                 ' the liegid join in the query. A file name shorter than six
                                 ' characters throws here, and that row is hidden.
-                                Dim SecPol As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", row.Item("filename").ToString.Substring(0, 6))
+                                Dim SecPol As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend(AlarmierungMain.ProvidedName, row.Item("filename").ToString.Substring(0, 6))
                                 ' At level 600 or above, a row stays only when EDITORS contains
                                 ' the user's PNR followed by ';'. Empty EDITORS always hides the
                                 ' row.

@@ -47,7 +47,7 @@ Public Class FNewAla
                 Dim drRemove As New ArrayList
                 For Each dr As DataRow In dt.Rows
                     Try
-                        Dim sp As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend("Alarmierungsmanagement", dr!liegid)
+                        Dim sp As LROOESecurityPolicy = LROOESecurityProvider.GetInheritedSecPolicyProjectDependend(AlarmierungMain.ProvidedName, dr!liegid)
                         If Not sp.AllowRead Then
                             drRemove.Add(dr)
                         End If
