@@ -168,9 +168,7 @@ Public Class AlarmierungMain
                             End If
                         Else
                             ' Below 600, a row is dropped when the per-site policy denies read.
-                            If Not msecp.AllowRead AndAlso msecp.GroupLevel <= 500 Then
-                                noaccess.Add(dr)
-                            ElseIf Not msecp.AllowRead AndAlso msecp.GroupLevel > 500 Then
+                            If Not msecp.AllowRead Then
                                 noaccess.Add(dr)
                             End If
                         End If

@@ -74,9 +74,7 @@ Public Class AlarmierungMainSearchProvider
                                     If row.Item("EDITORS").ToString.Length = 0 OrElse Not row.Item("EDITORS").ToString.Contains(LROOESecurityProvider.CurrentUser.PNR & ";") Then
                                         RowsToRemove.Add(row)
                                     End If
-                                ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel <= 500 Then
-                                    RowsToRemove.Add(row)
-                                ElseIf SecPol.AllowRead = False AndAlso SecPol.GroupLevel > 500 Then
+                                ElseIf SecPol.AllowRead = False Then
                                     RowsToRemove.Add(row)
                                 End If
                             Catch ex As Exception
